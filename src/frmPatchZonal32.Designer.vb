@@ -1,0 +1,83 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmPatchZonal32
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.lblPTMAEmail = New System.Windows.Forms.LinkLabel()
+        Me.btnHelpPDF = New System.Windows.Forms.Button()
+        Me.lblMessage = New System.Windows.Forms.Label()
+        Me.SuspendLayout()
+        '
+        'lblPTMAEmail
+        '
+        Me.lblPTMAEmail.AutoSize = True
+        Me.lblPTMAEmail.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPTMAEmail.Location = New System.Drawing.Point(55, 110)
+        Me.lblPTMAEmail.Name = "lblPTMAEmail"
+        Me.lblPTMAEmail.Size = New System.Drawing.Size(276, 17)
+        Me.lblPTMAEmail.TabIndex = 15
+        Me.lblPTMAEmail.TabStop = True
+        Me.lblPTMAEmail.Text = "https://support.esri.com/en/download/7582"
+        '
+        'btnHelpPDF
+        '
+        Me.btnHelpPDF.Location = New System.Drawing.Point(117, 157)
+        Me.btnHelpPDF.Name = "btnHelpPDF"
+        Me.btnHelpPDF.Size = New System.Drawing.Size(141, 45)
+        Me.btnHelpPDF.TabIndex = 14
+        Me.btnHelpPDF.Text = "OK"
+        Me.btnHelpPDF.UseVisualStyleBackColor = True
+        '
+        'lblMessage
+        '
+        Me.lblMessage.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblMessage.Location = New System.Drawing.Point(32, 23)
+        Me.lblMessage.Name = "lblMessage"
+        Me.lblMessage.Size = New System.Drawing.Size(327, 79)
+        Me.lblMessage.TabIndex = 13
+        Me.lblMessage.Text = "The 10.5.1 Spatial Analyst Zonal Statistics Patch is not installed on your machin" & _
+    "e.  Please install this patch and try again.  Details can be found at this URL:"
+        '
+        'frmPatchZonal32
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(381, 230)
+        Me.Controls.Add(Me.lblPTMAEmail)
+        Me.Controls.Add(Me.btnHelpPDF)
+        Me.Controls.Add(Me.lblMessage)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmPatchZonal32"
+        Me.ShowIcon = False
+        Me.ShowInTaskbar = False
+        Me.SizeGripStyle = System.Windows.Forms.SizeGripStyle.Hide
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "PTMApp Desktop - Patch Warning"
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents lblPTMAEmail As System.Windows.Forms.LinkLabel
+    Friend WithEvents btnHelpPDF As System.Windows.Forms.Button
+    Friend WithEvents lblMessage As System.Windows.Forms.Label
+End Class
