@@ -3,12 +3,11 @@ Imports ESRI.ArcGIS.Framework
 Public Class clsAdminPTMA
     Inherits ESRI.ArcGIS.Desktop.AddIns.Button
     Private pApp As IApplication = My.ArcMap.Application
-    Private _DisplayUnitsArea As clsDisplayUnitsArea = Nothing
     Public Sub New()
     End Sub
 
     Protected Overrides Sub OnClick()
-        Dim twSettings As New fSettingsPTMA
+        Dim twSettings As New frmAdmin
 
         ' ShowDialog is modal, so the status messages below appear only after the settings form
         ' closes.

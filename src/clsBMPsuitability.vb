@@ -30,7 +30,7 @@ Public Class clsBMPsuitability
     Protected Overrides Sub OnClick()
         Try
             'Check to see if using compatible version of ArcMap
-            Dim strVersion As String = System.Diagnostics.Process.GetCurrentProcess().MainModule.FileVersionInfo.FileVersion.ToString
+            Dim strVersion As String = System.Diagnostics.Process.GetCurrentProcess().MainModule.FileVersionInfo.FileVersion
             ' This is an exact string match on the running process's file version, so only that
             ' one build is refused and every other build passes.
             If strVersion = "10.5.0.6491" Then

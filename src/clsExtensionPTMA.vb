@@ -17,7 +17,7 @@ Public Class clsExtensionPTMA
     Private LK As New LicKey
     Private fileWriter As System.IO.StreamWriter
     Private _ExtensionState As esriExtensionState
-    Private _AdminSettings As clsAdminSettingsPTMA
+    Private _AdminSettings As clsSettingsPTMA
     Private _Settings As clsSettingsPTMA
 
     ''' <summary>

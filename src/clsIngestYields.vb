@@ -42,7 +42,7 @@ Public Class clsIngestYields
         If My.Settings.LicKeyPTMA = "ABCDEFG" Then
             LK.KeyCode = My.Settings.LicKeyPTMA
         Else
-            LK.KeyCode = DecryptLic()
+            LK.KeyCode = DecryptLic
         End If
         If LK.SerialNo = 0 Or LK.ProductID = 0 Or LK.OptValue = 0 Then
             Enabled = False
@@ -54,4 +54,30 @@ Public Class clsIngestYields
         End If
         Enabled = True
     End Sub
+
+    ''' <summary>
+    ''' True when the project's processing geodatabase exists; otherwise says so, as the tool
+    ''' buttons do, and returns False.
+    ''' </summary>
+    Private Function VerifyScenarioExists() As Boolean
+        Dim strFGDB As String = My.Settings.strProjTemplate & "\Processing.gdb"
+        If Not System.IO.Directory.Exists(strFGDB) Then
+            MsgBox("The processing geodatabase was not found at this location - " & strFGDB & "  Please verify your settings.", MsgBoxStyle.Exclamation)
+            Return False
+        End If
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Lets the user pick one or more yield CSV files; Nothing when the dialog is cancelled.
+    ''' </summary>
+    Private Function SelectCSVStructure() As String()
+        Using dlgCSV As New OpenFileDialog
+            dlgCSV.Title = "Select the yield CSV files"
+            dlgCSV.Filter = "CSV files (*.csv)|*.csv"
+            dlgCSV.Multiselect = True
+            If dlgCSV.ShowDialog() = DialogResult.Cancel Then Return Nothing
+            Return dlgCSV.FileNames
+        End Using
+    End Function
 End Class

@@ -27,7 +27,7 @@ Public Class clsWebUpdate
         If My.Settings.LicKeyPTMA = "ABCDEFG" Then
             LK.KeyCode = My.Settings.LicKeyPTMA
         Else
-            LK.KeyCode = DecryptLic()
+            LK.KeyCode = DecryptLic
         End If
         If LK.SerialNo = 0 Or LK.ProductID = 0 Or LK.OptValue = 0 Then
             Enabled = False

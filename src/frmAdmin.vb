@@ -446,7 +446,7 @@ Public Class frmAdmin
 
 
             ' This is the version of the host process's main executable, not of this assembly.
-            Dim StrArcMapVersion As String = System.Diagnostics.Process.GetCurrentProcess().MainModule.FileVersionInfo.FileVersion.ToString
+            Dim StrArcMapVersion As String = System.Diagnostics.Process.GetCurrentProcess().MainModule.FileVersionInfo.FileVersion
 
             Dim StrWinVersion = My.Computer.Info.OSVersion.ToString
             Dim oWrite As System.IO.StreamWriter

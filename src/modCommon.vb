@@ -218,7 +218,7 @@ Friend Module modCommon
         Path2PatchFinder = fileInfo.Directory.ToString & "\Files\PatchFinder.exe"
         Dim currentProcess As Process = Process.GetCurrentProcess
         ' Version of the host executable, compared exactly, so any other build skips every check.
-        Dim _releaseNumber As String = currentProcess.MainModule.FileVersionInfo.FileVersion.ToString
+        Dim _releaseNumber As String = currentProcess.MainModule.FileVersionInfo.FileVersion
 
         If _releaseNumber = "10.5.1.7333" Then
             Dim patchpath32 = fileInfo.Directory.ToString & "\Files\HEIpatch32.py"
