@@ -1,0 +1,90 @@
+Imports ArcMapHost
+Imports System.Reflection
+
+''' <summary>
+''' The add-in as the stand-in ArcMap loads it from the Config.esriaddinx beside the tests, made
+''' once per run, and the helpers the tests share.
+''' </summary>
+Friend Module AddIn
+    Private _host As AddInHost
+
+    Friend ReadOnly Property Folder As String = Path.GetDirectoryName(GetType(PTMApp.clsHelp).Assembly.Location)
+
+    Friend ReadOnly Property Settings As PTMApp.My.MySettings
+        Get
+            Return PTMApp.My.MySettings.Default
+        End Get
+    End Property
+
+    Friend ReadOnly Property Host As AddInHost
+        Get
+            If _host Is Nothing Then
+                Settings.LicKeyPTMA = "ABCDEFG"
+                _host = New AddInHost(Path.Combine(Folder, "Config.esriaddinx"))
+            End If
+            Return _host
+        End Get
+    End Property
+
+    Friend Function Button(ByVal className As String) As ESRI.ArcGIS.Desktop.AddIns.Button
+        Return Host.Buttons("Fenbedex_Engineering_Inc_PTMApp_" & className)
+    End Function
+
+    ''' <summary>A new project template folder holding the given sub-folders.</summary>
+    Friend Function NewProject(ParamArray folders As String()) As String
+        Dim project = Path.Combine(Path.GetTempPath(), "PTMAppTest_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(project)
+        For Each name In folders
+            Directory.CreateDirectory(Path.Combine(project, name))
+        Next
+        Return project
+    End Function
+
+    ''' <summary>What the action writes to standard output.</summary>
+    Friend Function Output(ByVal action As Action) As String
+        Dim previous = Console.Out
+        Dim writer As New StringWriter
+        Console.SetOut(writer)
+        Try
+            action()
+        Finally
+            Console.SetOut(previous)
+        End Try
+        Return writer.ToString()
+    End Function
+
+    ''' <summary>
+    ''' Runs the action; each modal window it opens meanwhile goes, in order, to the next responder
+    ''' (past the last one it is answered OK). Returns each window's text: a message box's message,
+    ''' else its caption.
+    ''' </summary>
+    Friend Function Dialogs(ByVal action As Action, ParamArray responders As Action(Of Form)()) As List(Of String)
+        Dim seen As New List(Of Form)
+        Dim texts As New List(Of String)
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   For Each window In Application.OpenForms.Cast(Of Form)().ToList()
+                                       If Not window.Modal OrElse Not window.Visible OrElse seen.Contains(window) Then Continue For
+                                       seen.Add(window)
+                                       Dim message = window.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                       texts.Add(If(message Is Nothing, window.Text, CStr(message.GetValue(window))))
+                                       If seen.Count <= responders.Length Then
+                                           responders(seen.Count - 1)(window)
+                                       Else
+                                           window.DialogResult = DialogResult.OK
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            action()
+        Finally
+            timer.Dispose()
+        End Try
+        Return texts
+    End Function
+
+    Friend Sub Answer(ByVal window As Form, ByVal result As DialogResult)
+        window.DialogResult = result
+    End Sub
+End Module
