@@ -62,17 +62,24 @@ Friend Module AddIn
         Dim seen As New List(Of Form)
         Dim texts As New List(Of String)
         Dim timer As New Timer With {.Interval = 50}
+        Dim clock = Stopwatch.StartNew()
+        Dim late As Boolean = False
         AddHandler timer.Tick, Sub()
+                                   If Not late AndAlso clock.Elapsed.TotalMinutes > 1 Then
+                                       ' Past a minute every window is cancelled, so that the test ends and fails.
+                                       late = True
+                                       seen.Clear()
+                                       texts.Add("(timed out)")
+                                   End If
                                    For Each window In Application.OpenForms.Cast(Of Form)().ToList()
                                        If Not window.Modal OrElse Not window.Visible OrElse seen.Contains(window) Then Continue For
                                        seen.Add(window)
                                        Dim message = window.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                                        texts.Add(If(message Is Nothing, window.Text, CStr(message.GetValue(window))))
-                                       If seen.Count <= responders.Length Then
-                                           responders(seen.Count - 1)(window)
-                                       Else
-                                           window.DialogResult = DialogResult.OK
-                                       End If
+                                       ' Posted, so that a dialog the responder opens finds this timer running.
+                                       Dim respond = If(late, Sub(w As Form) Answer(w, DialogResult.Cancel), If(seen.Count <= responders.Length, responders(seen.Count - 1), Sub(w As Form) Answer(w, DialogResult.OK)))
+                                       Dim answered = window
+                                       window.BeginInvoke(Sub() respond(answered))
                                    Next
                                End Sub
         timer.Start()
