@@ -1,5 +1,3 @@
-Imports ESRI.ArcGIS.Framework
-
 ''' <summary>
 ''' Toolbar button that opens the licence registration form. It is not licence-gated, so a key can
 ''' be entered while the tool buttons are disabled.
