@@ -26,6 +26,11 @@ Friend Module AddIn
         End Get
     End Property
 
+    ''' <summary>The extension as the buttons find it, once the host has loaded the add-in.</summary>
+    Friend Function Extension() As PTMApp.clsExtensionPTMA
+        Return If(Host Is Nothing, Nothing, PTMApp.clsExtensionPTMA.GetExtension())
+    End Function
+
     Friend Function Button(ByVal className As String) As ESRI.ArcGIS.Desktop.AddIns.Button
         Return Host.Buttons("Fenbedex_Engineering_Inc_PTMApp_" & className)
     End Function

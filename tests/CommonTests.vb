@@ -6,7 +6,7 @@ Public Class CommonTests
 
     <Fact>
     Public Sub ExtensionStartsWithTheDefaultKeyWritingNoLoaderAndShutdownRemovesIt()
-        Dim extension = clsExtensionPTMA.GetExtension()
+        Dim extension = AddIn.Extension()
         File.Delete(_loader)
         Assert.Empty(Dialogs(Sub() extension.Startup()))
         Assert.Equal("ABCDEFG", modCommon.DecryptLic)

@@ -69,9 +69,10 @@ Public Class ToolButtonTests
 
     <Fact>
     Public Sub AStoredKeyOtherThanTheDefaultIsDecryptedAndStillLeavesTheToolsDisabled()
+        Dim started = Extension()
         Try
             Settings.LicKeyPTMA = PTMApp.modCommon.EncryptStringAES("PTMA-TEST-KEY", "LICENSE_PASSPHRASE_PLACEHOLDER")
-            Dim shown = Dialogs(Sub() PTMApp.clsExtensionPTMA.GetExtension().Startup())
+            Dim shown = Dialogs(Sub() started.Startup())
             Host.UpdateButtons()
 
             Assert.Empty(shown)
