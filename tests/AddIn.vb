@@ -10,6 +10,9 @@ Friend Module AddIn
 
     Friend ReadOnly Property Folder As String = Path.GetDirectoryName(GetType(PTMApp.clsHelp).Assembly.Location)
 
+    ''' <summary>The error log that LogError writes beside the add-in.</summary>
+    Friend ReadOnly Property ErrorLog As String = Path.Combine(Folder, "LOG", "ERROR_LOG.txt")
+
     Friend ReadOnly Property Settings As PTMApp.My.MySettings
         Get
             Return PTMApp.My.MySettings.Default

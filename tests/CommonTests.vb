@@ -2,7 +2,6 @@ Imports PTMApp
 
 Public Class CommonTests
     Private ReadOnly _loader As String = Path.Combine(Folder, "Files", "HEIloadcore.py")
-    Private ReadOnly _errorLog As String = Path.Combine(Folder, "LOG", "ERROR_LOG.txt")
 
     <Fact>
     Public Sub ExtensionStartsWithTheDefaultKeyWritingNoLoaderAndShutdownRemovesIt()
@@ -19,21 +18,21 @@ Public Class CommonTests
 
     <Fact>
     Public Sub LogErrorAppendsEntriesShowsTheMessageAndStartsAfreshPastTheLimit()
-        File.Delete(_errorLog)
+        File.Delete(ErrorLog)
         modCommon.LogError(New Exception("first failure"))
         Dim shown = Dialogs(Sub() modCommon.LogError(New InvalidOperationException("second failure"), True, "Shown instead"))
 
         Assert.Equal({"Shown instead"}, shown)
-        Dim log = File.ReadAllText(_errorLog)
+        Dim log = File.ReadAllText(ErrorLog)
         Assert.True(log.IndexOf("Error Message: first failure") < log.IndexOf("Error Message: second failure"))
 
-        File.WriteAllText(_errorLog, New String("x"c, 10000001))
+        File.WriteAllText(ErrorLog, New String("x"c, 10000001))
         modCommon.LogError(New Exception("after the limit"))
-        log = File.ReadAllText(_errorLog)
+        log = File.ReadAllText(ErrorLog)
         Assert.StartsWith(Date.Now.ToShortDateString, log)
         Assert.Contains("Error Message: after the limit", log)
         Assert.True(log.Length < 10000)
-        File.Delete(_errorLog)
+        File.Delete(ErrorLog)
     End Sub
 
     <Fact>

@@ -3,7 +3,6 @@ Imports System.IO.Compression
 Imports PTMApp
 
 Public Class SettingsTests
-    Private ReadOnly _errorLog As String = Path.Combine(Folder, "LOG", "ERROR_LOG.txt")
 
     ''' <summary>Valid settings, the form to open on the given node.</summary>
     Private Sub ValidSettings(ByVal node As String)
@@ -12,7 +11,7 @@ Public Class SettingsTests
         Settings.strProjTemplate = NewProject()
         Settings.strEmailLog = "someone@agency.example"
         Settings.strZip = NewProject()
-        File.Delete(_errorLog)
+        File.Delete(ErrorLog)
     End Sub
 
     ''' <summary>Clicks the settings button and hands the form it opens to the action.</summary>
@@ -72,7 +71,7 @@ Public Class SettingsTests
     <Fact>
     Public Sub CreateZipFileHoldsTheDetailsTheErrorLogAndTheProjectLogs()
         ValidSettings("tvnLogs")
-        File.WriteAllText(_errorLog, "logged")
+        File.WriteAllText(ErrorLog, "logged")
         File.WriteAllText(Path.Combine(Settings.strProjTemplate, "~PTMApp_ErrorLog.txt"), "project log")
         Try
             Dim shown = WithSettingsForm(Sub(form)
@@ -91,7 +90,7 @@ Public Class SettingsTests
                 Assert.Contains("Project Template Workspace: " & Settings.strProjTemplate, details)
             End Using
         Finally
-            File.Delete(_errorLog)
+            File.Delete(ErrorLog)
         End Try
     End Sub
 

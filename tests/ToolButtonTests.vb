@@ -5,6 +5,10 @@ Public Class ToolButtonTests
         Implements ICommandItem
     End Class
 
+    Private Shared Function NoGeodatabase(ByVal project As String) As String
+        Return "The processing geodatabase was not found at this location - " & project & "\Processing.gdb  Please verify your settings."
+    End Function
+
     ''' <summary>
     ''' Each value is "index=path", where {P} is the project template, {G} its Processing.gdb and
     ''' {W} the statewide workspace.
@@ -63,7 +67,7 @@ Public Class ToolButtonTests
         Dim shown As List(Of String) = Nothing
         Dim printed = Output(Sub() shown = Dialogs(Sub() Button("clsCatchTT").Click()))
 
-        Assert.Equal({"The processing geodatabase was not found at this location - " & project & "\Processing.gdb  Please verify your settings."}, shown)
+        Assert.Equal({NoGeodatabase(project)}, shown)
         Assert.DoesNotContain("Tool: ", printed)
     End Sub
 
@@ -95,6 +99,6 @@ Public Class ToolButtonTests
         Dim project = NewProject()
         Settings.strProjTemplate = project
         Dim message = Dialogs(Sub() Button("clsIngestYields").Click())
-        Assert.Equal({"The processing geodatabase was not found at this location - " & project & "\Processing.gdb  Please verify your settings."}, message)
+        Assert.Equal({NoGeodatabase(project)}, message)
     End Sub
 End Class
