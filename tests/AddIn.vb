@@ -13,6 +13,22 @@ Friend Module AddIn
     ''' <summary>The error log that LogError writes beside the add-in.</summary>
     Friend ReadOnly Property ErrorLog As String = Path.Combine(Folder, "LOG", "ERROR_LOG.txt")
 
+    ''' <summary>Each run starts with no saved settings, as a new user's first start does.</summary>
+    Sub New()
+        FreshSettings()
+    End Sub
+
+    ''' <summary>Deletes the settings this test runner has saved and reads the defaults again.</summary>
+    Friend Sub FreshSettings()
+        Dim runner = Path.GetFileName(Assembly.GetEntryAssembly().Location) & "_*"
+        For Each company In Directory.GetDirectories(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData))
+            For Each saved In Directory.GetDirectories(company, runner)
+                Directory.Delete(saved, True)
+            Next
+        Next
+        Settings.Reload()
+    End Sub
+
     Friend ReadOnly Property Settings As PTMApp.My.MySettings
         Get
             Return PTMApp.My.MySettings.Default
@@ -22,7 +38,6 @@ Friend Module AddIn
     Friend ReadOnly Property Host As AddInHost
         Get
             If _host Is Nothing Then
-                Settings.LicKeyPTMA = "ABCDEFG"
                 _host = New AddInHost(Path.Combine(Folder, "Config.esriaddinx"))
             End If
             Return _host

@@ -20,7 +20,8 @@ Public Class SettingsTests
     End Function
 
     <Fact>
-    Public Sub SettingsSavedWithOkAreReadBackByANewForm()
+    Public Sub SettingsSavedWithOkAreReadBackAfterAReloadAndByANewForm()
+        FreshSettings()
         ValidSettings("tvnLogs")
         Dim workspace = Settings.strWorkspaceName
         Dim template = NewProject()
@@ -40,6 +41,8 @@ Public Class SettingsTests
         Assert.Equal("tvnLogs True", node)
         Assert.False(okAtOpen)
         Assert.Equal(template, Settings.strProjTemplate)
+        Settings.Reload()
+        Assert.Equal({"ABCDEFG", workspace, template}, {Settings.LicKeyPTMA, Settings.strWorkspaceName, Settings.strProjTemplate})
         Dim reread As String = Nothing
         WithSettingsForm(Sub(form)
                              reread = form.txtClipWorkspace.Text & " " & form.txtFromEmail.Text
