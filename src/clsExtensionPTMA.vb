@@ -89,6 +89,7 @@ Public Class clsExtensionPTMA
         Catch ex As System.Exception
             ' Any startup failure, including file access errors, shows only this message. The
             ' exception detail is not kept.
+            If fileWriter IsNot Nothing Then fileWriter.Close()
             MsgBox("Error loading extension!", MsgBoxStyle.Critical, "PTMApp Toolbar Error")
         End Try
     End Sub
@@ -129,13 +130,11 @@ Public Class clsExtensionPTMA
             ' *** Read the streams ***
             Dim output As String = ""
 
-            Using process1 As Process = Process.Start(processInfo)
-                Using reader As StreamReader = process1.StandardOutput
-                    ' ReadToEnd blocks until the script closes its output, so startup waits for
-                    ' the installer to finish.
-                    Dim output1 As String = reader.ReadToEnd() ' pick up STDOUT
-                    output = output1.Trim
-                End Using
+            Using reader As StreamReader = proc.StandardOutput
+                ' ReadToEnd blocks until the script closes its output, so startup waits for
+                ' the installer to finish.
+                Dim output1 As String = reader.ReadToEnd() ' pick up STDOUT
+                output = output1.Trim
             End Using
             Select Case output
                 Case "installed"

@@ -64,9 +64,9 @@ Public Class clsReductionRatio
 
             'Set the parameters
             strValProcGDB = My.Settings.strProjTemplate
-            ' Here the variable holds the project folder itself, so the check covers that folder
-            ' and Processing.gdb is appended only when the parameter is built.
-            If Directory.Exists(strValProcGDB) = False Then
+            ' Here the variable holds the project folder itself, so Processing.gdb is appended
+            ' for the check and when the parameter is built.
+            If Directory.Exists(strValProcGDB & "\Processing.gdb") = False Then
                 MsgBox("The processing geodatabase was not found at this location - " & strValProcGDB & "\Processing.gdb  Please verify your settings.", MsgBoxStyle.Exclamation) : Exit Sub
             End If
             ' Only parameter 0 is set; every other parameter keeps the tool's default.

@@ -362,7 +362,7 @@ Public Class frmAdmin
         Dim projectNewFolder As DirectoryInfo = Nothing
         Dim errorFilePath As String = txtZipPath.Text
         ' The timestamp is to the second, so a second run within the same second gives the same
-        ' name and is stopped by the Directory.Exists check below.
+        ' name and is stopped by the check for the folder or its zip below.
         Dim errorFolder As String = "PTMAppLogs_" & DateTime.Now.ToString("yyyyMMdd_HHmmss")
         Dim sourceZipPathFileName As String = ""
         sourceZipPathFileName = errorFilePath & "\" & errorFolder
@@ -399,7 +399,7 @@ Public Class frmAdmin
                 Return False
             End If
 
-            If Directory.Exists(sourceZipPathFileName) Then
+            If Directory.Exists(sourceZipPathFileName) Or File.Exists(sourceZipPathFileName & ".zip") Then
                 MsgBox("That folder path exists already.", MsgBoxStyle.Exclamation, "PTMApp Toolbar")
                 Return False
             End If
@@ -504,7 +504,11 @@ Public Class frmAdmin
 
                 Dim strDate As String
 
-                oApp = New Microsoft.Office.Interop.Outlook.Application
+                Try
+                    oApp = New Microsoft.Office.Interop.Outlook.Application
+                Catch ex As System.Runtime.InteropServices.COMException
+                    oApp = Nothing
+                End Try
 
                 If Not (oApp Is Nothing) Then
                     ' With a custom format the "/" is replaced by the current culture's date

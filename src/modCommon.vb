@@ -236,7 +236,7 @@ Friend Module modCommon
                 Path2PatchLog = fileInfo.Directory.ToString & "\Files\patches.log"
                 Dim myprocess As New System.Diagnostics.Process()
                 Dim PatchInfo As New System.Diagnostics.ProcessStartInfo()
-                PatchInfo.Arguments = "/s " & Path2PatchLog
+                PatchInfo.Arguments = "/s """ & Path2PatchLog & """"
                 PatchInfo.WindowStyle = System.Diagnostics.ProcessWindowStyle.Hidden
                 PatchInfo.FileName = Path2PatchFinder
                 PatchInfo.UseShellExecute = False
@@ -362,7 +362,7 @@ Friend Module modCommon
                 Path2PatchLog = fileInfo.Directory.ToString & "\Files\patches.log"
                 Dim myprocess As New System.Diagnostics.Process()
                 Dim PatchInfo As New System.Diagnostics.ProcessStartInfo()
-                PatchInfo.Arguments = "/s " & Path2PatchLog
+                PatchInfo.Arguments = "/s """ & Path2PatchLog & """"
                 PatchInfo.WindowStyle = System.Diagnostics.ProcessWindowStyle.Hidden
                 PatchInfo.FileName = Path2PatchFinder
                 PatchInfo.UseShellExecute = False

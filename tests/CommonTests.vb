@@ -4,10 +4,21 @@ Public Class CommonTests
     Private ReadOnly _loader As String = Path.Combine(Folder, "Files", "HEIloadcore.py")
 
     <Fact>
-    Public Sub ExtensionStartsWithTheDefaultKeyWritingNoLoaderAndShutdownRemovesIt()
+    Public Sub ExtensionStartRunsTheInstallerOnceWritesNoLoaderWithTheDefaultKeyAndShutdownRemovesIt()
         Dim extension = AddIn.Extension()
         File.Delete(_loader)
-        Assert.Empty(Dialogs(Sub() extension.Startup()))
+        ' The stand-in cmd hands C:\Python27\ArcGIS10.6\python to sh, which drops the backslashes.
+        Dim python = NewProject()
+        File.WriteAllText(Path.Combine(python, "C:Python27ArcGIS10.6python"), "#!/bin/sh" & vbLf & "echo ""$@"" >> ""$0.runs""" & vbLf & "echo installed" & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(python, "C:Python27ArcGIS10.6python")).WaitForExit()
+        Dim searched = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", python & ":" & searched)
+        Try
+            Assert.Empty(Dialogs(Sub() extension.Startup()))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", searched)
+        End Try
+        Assert.EndsWith("HEIinstall.py 0.1", Assert.Single(File.ReadAllLines(Path.Combine(python, "C:Python27ArcGIS10.6python.runs"))))
         Assert.Equal("ABCDEFG", modCommon.DecryptLic)
         Assert.False(File.Exists(_loader))
 
