@@ -7,18 +7,18 @@ Public Class CommonTests
     Public Sub ExtensionStartRunsTheInstallerOnceWritesNoLoaderWithTheDefaultKeyAndShutdownRemovesIt()
         Dim extension = AddIn.Extension()
         File.Delete(_loader)
-        ' The stand-in cmd hands C:\Python27\ArcGIS10.6\python to sh, which drops the backslashes.
-        Dim python = NewProject()
-        File.WriteAllText(Path.Combine(python, "C:Python27ArcGIS10.6python"), "#!/bin/sh" & vbLf & "echo ""$@"" >> ""$0.runs""" & vbLf & "echo installed" & vbLf)
-        Process.Start("chmod", "+x " & Path.Combine(python, "C:Python27ArcGIS10.6python")).WaitForExit()
+        ' C:\Python27\ArcGIS10.6\python reaches sh, through the stand-in cmd, without its backslashes.
+        Dim python = Path.Combine(NewProject(), "C:Python27ArcGIS10.6python")
+        File.WriteAllText(python, "#!/bin/sh" & vbLf & "echo ""$@"" >> ""$0.runs""" & vbLf & "echo installed" & vbLf)
+        Process.Start("chmod", "+x " & python).WaitForExit()
         Dim searched = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", python & ":" & searched)
+        Environment.SetEnvironmentVariable("PATH", Path.GetDirectoryName(python) & ":" & searched)
         Try
             Assert.Empty(Dialogs(Sub() extension.Startup()))
         Finally
             Environment.SetEnvironmentVariable("PATH", searched)
         End Try
-        Assert.EndsWith("HEIinstall.py 0.1", Assert.Single(File.ReadAllLines(Path.Combine(python, "C:Python27ArcGIS10.6python.runs"))))
+        Assert.EndsWith("HEIinstall.py 0.1", Assert.Single(File.ReadAllLines(python & ".runs")))
         Assert.Equal("ABCDEFG", modCommon.DecryptLic)
         Assert.False(File.Exists(_loader))
 
