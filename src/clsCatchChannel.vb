@@ -91,31 +91,26 @@ Public Class clsCatchChannel
             pParamEdit.Value = dataType.CreateValue(strOut)
 
             ' Parameters 6 to 9 are table paths in the same geodatabase, for example
-            ' C:\Proj\Processing.gdb\table_p_res_catchment. The variable suffixes do not match the
-            ' element indexes.
+            ' C:\Proj\Processing.gdb\table_p_res_catchment.
             pGPParam = pParamInfoArray.Element(6)
             pParamEdit = pGPParam
             dataType = pGPParam.DataType
-            Dim strOutTable4 = strOut & "\table_p_res_catchment"
-            pParamEdit.Value = dataType.CreateValue(strOutTable4)
+            pParamEdit.Value = dataType.CreateValue(strOut & "\table_p_res_catchment")
 
             pGPParam = pParamInfoArray.Element(7)
             pParamEdit = pGPParam
             dataType = pGPParam.DataType
-            Dim strOutTable7 = strOut & "\table_p_res_catchment_route"
-            pParamEdit.Value = dataType.CreateValue(strOutTable7)
+            pParamEdit.Value = dataType.CreateValue(strOut & "\table_p_res_catchment_route")
 
             pGPParam = pParamInfoArray.Element(8)
             pParamEdit = pGPParam
             dataType = pGPParam.DataType
-            Dim strOutTable5 = strOut & "\table_adj_catchment"
-            pParamEdit.Value = dataType.CreateValue(strOutTable5)
+            pParamEdit.Value = dataType.CreateValue(strOut & "\table_adj_catchment")
 
             pGPParam = pParamInfoArray.Element(9)
             pParamEdit = pGPParam
             dataType = pGPParam.DataType
-            Dim strOutTable8 = strOut & "\table_adj_catchment_route"
-            pParamEdit.Value = dataType.CreateValue(strOutTable8)
+            pParamEdit.Value = dataType.CreateValue(strOut & "\table_adj_catchment_route")
 
             tool.Invoke(pParamInfoArray)
 

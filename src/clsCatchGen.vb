@@ -90,37 +90,32 @@ Public Class clsCatchGen
             ' ***** SET TABLE 3 OUTPUT ****
             pGPParam = pParamInfoArray.Element(3)
             ' Parameters 3 to 7 are paths inside the same geodatabase, for example
-            ' C:\Proj\Processing.gdb\p_res_snap. The table numbers in the comments and variable
-            ' names do not match the element indexes.
+            ' C:\Proj\Processing.gdb\p_res_snap. The table numbers in the comments do not match
+            ' the element indexes.
             pParamEdit = pGPParam
             dataType = pGPParam.DataType
-            Dim strOutTable3 = strOut & "\p_res_snap"
-            pParamEdit.Value = dataType.CreateValue(strOutTable3)
+            pParamEdit.Value = dataType.CreateValue(strOut & "\p_res_snap")
 
             ' ***** SET TABLE 5 OUTPUT ****
             pGPParam = pParamInfoArray.Element(4)
             pParamEdit = pGPParam
             dataType = pGPParam.DataType
-            Dim strOutTable5 = strOut & "\catchment"
-            pParamEdit.Value = dataType.CreateValue(strOutTable5)
+            pParamEdit.Value = dataType.CreateValue(strOut & "\catchment")
 
             pGPParam = pParamInfoArray.Element(5)
             pParamEdit = pGPParam
             dataType = pGPParam.DataType
-            Dim strOutTable7 = strOut & "\pp_catchment"
-            pParamEdit.Value = dataType.CreateValue(strOutTable7)
+            pParamEdit.Value = dataType.CreateValue(strOut & "\pp_catchment")
 
             pGPParam = pParamInfoArray.Element(6)
             pParamEdit = pGPParam
             dataType = pGPParam.DataType
-            Dim strOutTable4 = strOut & "\adj_catchment"
-            pParamEdit.Value = dataType.CreateValue(strOutTable4)
+            pParamEdit.Value = dataType.CreateValue(strOut & "\adj_catchment")
 
             pGPParam = pParamInfoArray.Element(7)
             pParamEdit = pGPParam
             dataType = pGPParam.DataType
-            Dim strOutTable6 = strOut & "\p_res_catchment"
-            pParamEdit.Value = dataType.CreateValue(strOutTable6)
+            pParamEdit.Value = dataType.CreateValue(strOut & "\p_res_catchment")
             ' Execute tool
             tool.Invoke(pParamInfoArray)
 

@@ -94,19 +94,17 @@ Public Class clsCatchLakesScaleLoads
             ' ***** SET TABLE 3 OUTPUT ****
             pGPParam = pParamInfoArray.Element(2)
             ' Parameters 2 and 3 are tables in the same geodatabase, for example
-            ' C:\Proj\Processing.gdb\table_treat_train_catch. The variable suffixes do not match
-            ' the indexes.
+            ' C:\Proj\Processing.gdb\table_treat_train_catch. The table number in the comment
+            ' above does not match the index.
             pParamEdit = pGPParam
             dataType = pGPParam.DataType
-            Dim strOutTable4 = strOut & "\table_treat_train_catch"
-            pParamEdit.Value = dataType.CreateValue(strOutTable4)
+            pParamEdit.Value = dataType.CreateValue(strOut & "\table_treat_train_catch")
 
             ' ***** SET TABLE OUTPUT ****
             pGPParam = pParamInfoArray.Element(3)
             pParamEdit = pGPParam
             dataType = pGPParam.DataType
-            Dim strOutTable5 = strOut & "\table_treat_train_p_res"
-            pParamEdit.Value = dataType.CreateValue(strOutTable5)
+            pParamEdit.Value = dataType.CreateValue(strOut & "\table_treat_train_p_res")
 
             ' Execute tool
             tool.Invoke(pParamInfoArray)
