@@ -10,8 +10,8 @@ Public Class clsCatchSummarize
             'EVAL current version vs new version to run update script
             If PatchValidation() Then Exit Sub
 
-            Dim pApp As clsExtensionPTMA = clsExtensionPTMA.GetExtension
-            If pApp Is Nothing Then
+            Dim pExt As clsExtensionPTMA = clsExtensionPTMA.GetExtension
+            If pExt Is Nothing Then
                 MsgBox("The PTMApp extension was not found.", MsgBoxStyle.Exclamation, "PTMApp Toolbar")
                 Return
             End If

@@ -13,8 +13,8 @@ Public Class clsIngestYields
         Try
             'EVAL current version vs new version to run update script
             If PatchValidation() Then Exit Sub
-            Dim pApp = clsExtensionPTMA.GetExtension
-            If pApp Is Nothing Then
+            Dim pExt = clsExtensionPTMA.GetExtension
+            If pExt Is Nothing Then
                 MsgBox("The PTMApp extension was not found.", MsgBoxStyle.Exclamation, "PTMApp Toolbar")
                 Return
             End If
