@@ -25,7 +25,7 @@ Partial Class frmHelpMsg
         Me.btnHelpPDF = New System.Windows.Forms.Button()
         Me.Label4 = New System.Windows.Forms.Label()
         Me.lblPTMAEmail = New System.Windows.Forms.LinkLabel()
-        Me.blnErrorSub = New System.Windows.Forms.Button()
+        Me.btnErrorSub = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
         'btnHelpPDF
@@ -57,21 +57,21 @@ Partial Class frmHelpMsg
         Me.lblPTMAEmail.TabStop = True
         Me.lblPTMAEmail.Text = "helpdesk@support.example"
         '
-        'blnErrorSub
+        'btnErrorSub
         '
-        Me.blnErrorSub.Location = New System.Drawing.Point(189, 90)
-        Me.blnErrorSub.Name = "blnErrorSub"
-        Me.blnErrorSub.Size = New System.Drawing.Size(141, 45)
-        Me.blnErrorSub.TabIndex = 8
-        Me.blnErrorSub.Text = "PTMApp Error Submission"
-        Me.blnErrorSub.UseVisualStyleBackColor = True
+        Me.btnErrorSub.Location = New System.Drawing.Point(189, 90)
+        Me.btnErrorSub.Name = "btnErrorSub"
+        Me.btnErrorSub.Size = New System.Drawing.Size(141, 45)
+        Me.btnErrorSub.TabIndex = 8
+        Me.btnErrorSub.Text = "PTMApp Error Submission"
+        Me.btnErrorSub.UseVisualStyleBackColor = True
         '
         'frmHelpMsg
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(357, 154)
-        Me.Controls.Add(Me.blnErrorSub)
+        Me.Controls.Add(Me.btnErrorSub)
         Me.Controls.Add(Me.lblPTMAEmail)
         Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.btnHelpPDF)
@@ -88,5 +88,5 @@ Partial Class frmHelpMsg
     Friend WithEvents btnHelpPDF As System.Windows.Forms.Button
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents lblPTMAEmail As System.Windows.Forms.LinkLabel
-    Friend WithEvents blnErrorSub As System.Windows.Forms.Button
+    Friend WithEvents btnErrorSub As System.Windows.Forms.Button
 End Class

@@ -33,7 +33,7 @@ Public Class frmHelpMsg
         End Try
     End Sub
 
-    Private Sub blnErrorSub_Click(sender As Object, e As EventArgs) Handles blnErrorSub.Click
+    Private Sub btnErrorSub_Click(sender As Object, e As EventArgs) Handles btnErrorSub.Click
         Try
             Dim strPath As String = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location) & "\Files\PTMAppError.pdf"
             If My.Computer.FileSystem.FileExists(strPath) Then
