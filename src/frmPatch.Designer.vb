@@ -23,8 +23,8 @@ Partial Class frmPatch
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.lblMessage = New System.Windows.Forms.Label()
-        Me.btnHelpPDF = New System.Windows.Forms.Button()
-        Me.lblPTMAEmail = New System.Windows.Forms.LinkLabel()
+        Me.btnOK = New System.Windows.Forms.Button()
+        Me.lblPatchURL = New System.Windows.Forms.LinkLabel()
         Me.SuspendLayout()
         '
         'lblMessage
@@ -37,33 +37,33 @@ Partial Class frmPatch
         Me.lblMessage.Text = "The 10.6.1 Raster Patch is not installed on your machine.  Please install this pa" & _
     "tch and try again.  Details can be found at this URL:"
         '
-        'btnHelpPDF
+        'btnOK
         '
-        Me.btnHelpPDF.Location = New System.Drawing.Point(113, 138)
-        Me.btnHelpPDF.Name = "btnHelpPDF"
-        Me.btnHelpPDF.Size = New System.Drawing.Size(141, 45)
-        Me.btnHelpPDF.TabIndex = 8
-        Me.btnHelpPDF.Text = "OK"
-        Me.btnHelpPDF.UseVisualStyleBackColor = True
+        Me.btnOK.Location = New System.Drawing.Point(113, 138)
+        Me.btnOK.Name = "btnOK"
+        Me.btnOK.Size = New System.Drawing.Size(141, 45)
+        Me.btnOK.TabIndex = 8
+        Me.btnOK.Text = "OK"
+        Me.btnOK.UseVisualStyleBackColor = True
         '
-        'lblPTMAEmail
+        'lblPatchURL
         '
-        Me.lblPTMAEmail.AutoSize = True
-        Me.lblPTMAEmail.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblPTMAEmail.Location = New System.Drawing.Point(54, 95)
-        Me.lblPTMAEmail.Name = "lblPTMAEmail"
-        Me.lblPTMAEmail.Size = New System.Drawing.Size(276, 17)
-        Me.lblPTMAEmail.TabIndex = 9
-        Me.lblPTMAEmail.TabStop = True
-        Me.lblPTMAEmail.Text = "https://support.esri.com/en/download/7653"
+        Me.lblPatchURL.AutoSize = True
+        Me.lblPatchURL.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPatchURL.Location = New System.Drawing.Point(54, 95)
+        Me.lblPatchURL.Name = "lblPatchURL"
+        Me.lblPatchURL.Size = New System.Drawing.Size(276, 17)
+        Me.lblPatchURL.TabIndex = 9
+        Me.lblPatchURL.TabStop = True
+        Me.lblPatchURL.Text = "https://support.esri.com/en/download/7653"
         '
         'frmPatch
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(381, 214)
-        Me.Controls.Add(Me.lblPTMAEmail)
-        Me.Controls.Add(Me.btnHelpPDF)
+        Me.Controls.Add(Me.lblPatchURL)
+        Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.lblMessage)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False
@@ -79,6 +79,6 @@ Partial Class frmPatch
     End Sub
 
     Friend WithEvents lblMessage As System.Windows.Forms.Label
-    Friend WithEvents btnHelpPDF As System.Windows.Forms.Button
-    Friend WithEvents lblPTMAEmail As System.Windows.Forms.LinkLabel
+    Friend WithEvents btnOK As System.Windows.Forms.Button
+    Friend WithEvents lblPatchURL As System.Windows.Forms.LinkLabel
 End Class

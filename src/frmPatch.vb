@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 
 Public Class frmPatch
-    Private Sub btnHelpPDF_Click(sender As Object, e As EventArgs) Handles btnHelpPDF.Click
+    Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         Try
             ' Setting DialogResult closes the form when it is shown with ShowDialog.
             DialogResult = Windows.Forms.DialogResult.OK
@@ -11,9 +11,9 @@ Public Class frmPatch
     End Sub
 
 
-    Private Sub lblPTMAEmail_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblPTMAEmail.LinkClicked
+    Private Sub lblPatchURL_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblPatchURL.LinkClicked
         Try
-            lblPTMAEmail.LinkVisited = True
+            lblPatchURL.LinkVisited = True
             ' This URL is separate from the label text; change both together.
             Dim strURL As String = "https://support.esri.com/en/download/7653"
             Process.Start(strURL)

@@ -22,30 +22,30 @@ Partial Class frmPatchInt64
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.lblPTMAEmail = New System.Windows.Forms.LinkLabel()
-        Me.btnHelpPDF = New System.Windows.Forms.Button()
+        Me.lblPatchURL = New System.Windows.Forms.LinkLabel()
+        Me.btnOK = New System.Windows.Forms.Button()
         Me.lblMessage = New System.Windows.Forms.Label()
         Me.SuspendLayout()
         '
-        'lblPTMAEmail
+        'lblPatchURL
         '
-        Me.lblPTMAEmail.AutoSize = True
-        Me.lblPTMAEmail.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblPTMAEmail.Location = New System.Drawing.Point(42, 107)
-        Me.lblPTMAEmail.Name = "lblPTMAEmail"
-        Me.lblPTMAEmail.Size = New System.Drawing.Size(276, 17)
-        Me.lblPTMAEmail.TabIndex = 12
-        Me.lblPTMAEmail.TabStop = True
-        Me.lblPTMAEmail.Text = "https://support.esri.com/en/download/7551"
+        Me.lblPatchURL.AutoSize = True
+        Me.lblPatchURL.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPatchURL.Location = New System.Drawing.Point(42, 107)
+        Me.lblPatchURL.Name = "lblPatchURL"
+        Me.lblPatchURL.Size = New System.Drawing.Size(276, 17)
+        Me.lblPatchURL.TabIndex = 12
+        Me.lblPatchURL.TabStop = True
+        Me.lblPatchURL.Text = "https://support.esri.com/en/download/7551"
         '
-        'btnHelpPDF
+        'btnOK
         '
-        Me.btnHelpPDF.Location = New System.Drawing.Point(101, 150)
-        Me.btnHelpPDF.Name = "btnHelpPDF"
-        Me.btnHelpPDF.Size = New System.Drawing.Size(141, 45)
-        Me.btnHelpPDF.TabIndex = 11
-        Me.btnHelpPDF.Text = "OK"
-        Me.btnHelpPDF.UseVisualStyleBackColor = True
+        Me.btnOK.Location = New System.Drawing.Point(101, 150)
+        Me.btnOK.Name = "btnOK"
+        Me.btnOK.Size = New System.Drawing.Size(141, 45)
+        Me.btnOK.TabIndex = 11
+        Me.btnOK.Text = "OK"
+        Me.btnOK.UseVisualStyleBackColor = True
         '
         'lblMessage
         '
@@ -63,8 +63,8 @@ Partial Class frmPatchInt64
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(381, 230)
-        Me.Controls.Add(Me.lblPTMAEmail)
-        Me.Controls.Add(Me.btnHelpPDF)
+        Me.Controls.Add(Me.lblPatchURL)
+        Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.lblMessage)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False
@@ -78,7 +78,7 @@ Partial Class frmPatchInt64
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents lblPTMAEmail As System.Windows.Forms.LinkLabel
-    Friend WithEvents btnHelpPDF As System.Windows.Forms.Button
+    Friend WithEvents lblPatchURL As System.Windows.Forms.LinkLabel
+    Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents lblMessage As System.Windows.Forms.Label
 End Class

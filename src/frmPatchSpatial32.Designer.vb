@@ -22,30 +22,30 @@ Partial Class frmPatchSpatial32
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.lblPTMAEmail = New System.Windows.Forms.LinkLabel()
-        Me.btnHelpPDF = New System.Windows.Forms.Button()
+        Me.lblPatchURL = New System.Windows.Forms.LinkLabel()
+        Me.btnOK = New System.Windows.Forms.Button()
         Me.lblMessage = New System.Windows.Forms.Label()
         Me.SuspendLayout()
         '
-        'lblPTMAEmail
+        'lblPatchURL
         '
-        Me.lblPTMAEmail.AutoSize = True
-        Me.lblPTMAEmail.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblPTMAEmail.Location = New System.Drawing.Point(49, 112)
-        Me.lblPTMAEmail.Name = "lblPTMAEmail"
-        Me.lblPTMAEmail.Size = New System.Drawing.Size(276, 17)
-        Me.lblPTMAEmail.TabIndex = 15
-        Me.lblPTMAEmail.TabStop = True
-        Me.lblPTMAEmail.Text = "https://support.esri.com/en/download/7685"
+        Me.lblPatchURL.AutoSize = True
+        Me.lblPatchURL.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPatchURL.Location = New System.Drawing.Point(49, 112)
+        Me.lblPatchURL.Name = "lblPatchURL"
+        Me.lblPatchURL.Size = New System.Drawing.Size(276, 17)
+        Me.lblPatchURL.TabIndex = 15
+        Me.lblPatchURL.TabStop = True
+        Me.lblPatchURL.Text = "https://support.esri.com/en/download/7685"
         '
-        'btnHelpPDF
+        'btnOK
         '
-        Me.btnHelpPDF.Location = New System.Drawing.Point(111, 155)
-        Me.btnHelpPDF.Name = "btnHelpPDF"
-        Me.btnHelpPDF.Size = New System.Drawing.Size(141, 45)
-        Me.btnHelpPDF.TabIndex = 14
-        Me.btnHelpPDF.Text = "OK"
-        Me.btnHelpPDF.UseVisualStyleBackColor = True
+        Me.btnOK.Location = New System.Drawing.Point(111, 155)
+        Me.btnOK.Name = "btnOK"
+        Me.btnOK.Size = New System.Drawing.Size(141, 45)
+        Me.btnOK.TabIndex = 14
+        Me.btnOK.Text = "OK"
+        Me.btnOK.UseVisualStyleBackColor = True
         '
         'lblMessage
         '
@@ -64,8 +64,8 @@ Partial Class frmPatchSpatial32
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(381, 224)
-        Me.Controls.Add(Me.lblPTMAEmail)
-        Me.Controls.Add(Me.btnHelpPDF)
+        Me.Controls.Add(Me.lblPatchURL)
+        Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.lblMessage)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False
@@ -79,7 +79,7 @@ Partial Class frmPatchSpatial32
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents lblPTMAEmail As LinkLabel
-    Friend WithEvents btnHelpPDF As Button
+    Friend WithEvents lblPatchURL As LinkLabel
+    Friend WithEvents btnOK As Button
     Friend WithEvents lblMessage As Label
 End Class

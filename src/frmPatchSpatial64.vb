@@ -2,7 +2,7 @@ Public Class frmPatchSpatial64
     ''' <summary>
     ''' Setting DialogResult closes a dialog opened with ShowDialog.
     ''' </summary>
-    Private Sub btnHelpPDF_Click(sender As Object, e As EventArgs) Handles btnHelpPDF.Click
+    Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         Try
             Me.DialogResult = Windows.Forms.DialogResult.OK
 
@@ -11,9 +11,9 @@ Public Class frmPatchSpatial64
         End Try
     End Sub
 
-    Private Sub lblPTMAEmail_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblPTMAEmail.LinkClicked
+    Private Sub lblPatchURL_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblPatchURL.LinkClicked
         Try
-            Me.lblPTMAEmail.LinkVisited = True
+            Me.lblPatchURL.LinkVisited = True
 
             ' Opens this URL, not the label text; keep both matching.
             System.Diagnostics.Process.Start("https://support.esri.com/en/download/7685")

@@ -1,7 +1,7 @@
 Public Class frmPatchZonal64
 
 
-    Private Sub btnHelpPDF_Click(sender As Object, e As EventArgs) Handles btnHelpPDF.Click
+    Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         Try
             ' Setting DialogResult closes the modal dialog, so ShowDialog returns OK.
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -10,9 +10,9 @@ Public Class frmPatchZonal64
         End Try
     End Sub
 
-    Private Sub lblPTMAEmail_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblPTMAEmail.LinkClicked
+    Private Sub lblPatchURL_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblPatchURL.LinkClicked
         Try
-            lblPTMAEmail.LinkVisited = True
+            lblPatchURL.LinkVisited = True
             ' Opens the URL in the default browser; failures are logged and shown.
             System.Diagnostics.Process.Start("https://support.esri.com/en/download/7582")
         Catch ex As Exception

@@ -1,7 +1,7 @@
 Option Strict On
 Option Explicit On
 Public Class frmPatchwin7
-    Private Sub btnHelpPDF_Click(sender As Object, e As EventArgs) Handles btnHelpPDF.Click
+    Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         Try
             ' Setting DialogResult closes a form shown with ShowDialog.
             DialogResult = Windows.Forms.DialogResult.OK
@@ -9,9 +9,9 @@ Public Class frmPatchwin7
             LogError(ex, True, "")
         End Try
     End Sub
-    Private Sub lblPTMAEmail_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblPTMAEmail.LinkClicked
+    Private Sub lblPatchURL_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblPatchURL.LinkClicked
         Try
-            Me.lblPTMAEmail.LinkVisited = True
+            Me.lblPatchURL.LinkVisited = True
             ' The shell opens this in the default browser. Keep this address matching the label
             ' text.
             System.Diagnostics.Process.Start("https://support.esri.com/en/download/7579")
