@@ -133,8 +133,7 @@ Public Class clsExtensionPTMA
             Using reader As StreamReader = proc.StandardOutput
                 ' ReadToEnd blocks until the script closes its output, so startup waits for
                 ' the installer to finish.
-                Dim output1 As String = reader.ReadToEnd() ' pick up STDOUT
-                output = output1.Trim
+                output = reader.ReadToEnd().Trim ' pick up STDOUT
             End Using
             Select Case output
                 Case "installed"

@@ -29,10 +29,10 @@ Friend Module modCommon
                 ' exists.
                 LogFileFound = True
             Else
-                Dim fib As FileInfo = My.Computer.FileSystem.GetFileInfo(sPath)
+                Dim logFileInfo As FileInfo = My.Computer.FileSystem.GetFileInfo(sPath)
                 ' Over 10,000,000 bytes the log is recreated empty, so earlier entries are lost;
                 ' size is checked before writing, so the file can pass the limit by one entry.
-                If fib.Length > MAX_LOG_BYTES Then
+                If logFileInfo.Length > MAX_LOG_BYTES Then
                     LogFileFound = True
                 End If
             End If
@@ -190,10 +190,9 @@ Friend Module modCommon
         If TotalLine <= Line2Read Then
             Return "No Such Line"
         End If
-        Dim fileReader As Array = System.IO.File.ReadAllLines(File_Path)
+        Dim fileLines As String() = System.IO.File.ReadAllLines(File_Path)
 
-        Dim ReadResult As String = fileReader(Line2Read)
-        Return ReadResult
+        Return fileLines(Line2Read)
     End Function
     Friend Function FileGdbWorkspaceFromPath(ByVal Path As String) As ESRI.ArcGIS.Geodatabase.IWorkspace2
         'create a File GDB  workspace factory by specifying where the file gdb is and what workspace name it is
