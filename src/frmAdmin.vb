@@ -435,9 +435,9 @@ Public Class frmAdmin
                 Dim Cdrive = My.Computer.FileSystem.GetDriveInfo("C:\")
                 ' Bytes / 1048576 / 1024 gives GB, e.g. 500,000,000,000 bytes gives 465.66 after
                 ' rounding to two places.
-                drivesizeFreeSpace = String.Format("{0} GB", Math.Round(Cdrive.TotalFreeSpace / 1048576 / 1024, 2)).ToString
-                drivesizeAvailableSpace = String.Format("{0} GB", Math.Round(Cdrive.AvailableFreeSpace / 1048576 / 1024, 2)).ToString
-                drivesize = String.Format("{0} GB", Math.Round(Cdrive.TotalSize / 1048576 / 1024, 2)).ToString
+                drivesizeFreeSpace = String.Format("{0} GB", Math.Round(Cdrive.TotalFreeSpace / 1048576 / 1024, 2))
+                drivesizeAvailableSpace = String.Format("{0} GB", Math.Round(Cdrive.AvailableFreeSpace / 1048576 / 1024, 2))
+                drivesize = String.Format("{0} GB", Math.Round(Cdrive.TotalSize / 1048576 / 1024, 2))
             Catch ex As Exception
                 drivesizeFreeSpace = "N/A - No C drive available!"
                 drivesizeAvailableSpace = "N/A - No C drive available!"
@@ -448,7 +448,7 @@ Public Class frmAdmin
             ' This is the version of the host process's main executable, not of this assembly.
             Dim StrArcMapVersion As String = System.Diagnostics.Process.GetCurrentProcess().MainModule.FileVersionInfo.FileVersion
 
-            Dim StrWinVersion = My.Computer.Info.OSVersion.ToString
+            Dim StrWinVersion = My.Computer.Info.OSVersion
             Dim oWrite As System.IO.StreamWriter
             ' Append mode on a file that was just created empty, so the details are written once.
             oWrite = New System.IO.StreamWriter(errorDetailsFile, True)
@@ -459,10 +459,10 @@ Public Class frmAdmin
             oWrite.WriteLine("ArcMap Version: " + StrArcMapVersion)
             oWrite.WriteLine("Computer Name: " + machineName)
             oWrite.WriteLine("Computer Version: " + StrWinVersion)
-            oWrite.WriteLine("Computer Total Physical Memory: " + String.Format("{0} GB", Math.Round((My.Computer.Info.TotalPhysicalMemory / 1048576) / 1024, 2)).ToString)
-            oWrite.WriteLine("Computer Available Physical Memory: " + String.Format("{0} GB", Math.Round((My.Computer.Info.AvailablePhysicalMemory / 1048576) / 1024, 2)).ToString)
-            oWrite.WriteLine("Computer Total Virtual Memory: " + String.Format("{0} GB", Math.Round((My.Computer.Info.TotalVirtualMemory / 1048576) / 1024, 2)).ToString)
-            oWrite.WriteLine("Computer Available Virtual Memory: " + String.Format("{0} GB", Math.Round((My.Computer.Info.AvailableVirtualMemory / 1048576) / 1024, 2)).ToString)
+            oWrite.WriteLine("Computer Total Physical Memory: " + String.Format("{0} GB", Math.Round((My.Computer.Info.TotalPhysicalMemory / 1048576) / 1024, 2)))
+            oWrite.WriteLine("Computer Available Physical Memory: " + String.Format("{0} GB", Math.Round((My.Computer.Info.AvailablePhysicalMemory / 1048576) / 1024, 2)))
+            oWrite.WriteLine("Computer Total Virtual Memory: " + String.Format("{0} GB", Math.Round((My.Computer.Info.TotalVirtualMemory / 1048576) / 1024, 2)))
+            oWrite.WriteLine("Computer Available Virtual Memory: " + String.Format("{0} GB", Math.Round((My.Computer.Info.AvailableVirtualMemory / 1048576) / 1024, 2)))
             oWrite.WriteLine("Computer Cores: " & Environment.ProcessorCount)
             oWrite.WriteLine("Computer C Drive - Total Size: " + drivesize)
             oWrite.WriteLine("Computer C Drive - Total Free Space: " + drivesizeFreeSpace)
